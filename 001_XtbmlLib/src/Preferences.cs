@@ -80,7 +80,7 @@ namespace XtbmlLib {
             v3_DefaultDatabase = (string)Microsoft.Win32.Registry.GetValue(path, "Default Database", "Not found");
             tablesDirectory = (string)Microsoft.Win32.Registry.GetValue(path, "Default Directory", "Not found");
             tableMgrVersion = (string)Microsoft.Win32.Registry.GetValue(path, "Table Manager Version", "Not found");
-            if (tableMgrVersion == "Not Found") {
+            if (tableMgrVersion == "Not found") {
                 tableMgrVersion = "4";
             }
         }

@@ -645,7 +645,7 @@ namespace XtbmlLib {
                         // Writes beginning table tag.
                         writer.WriteStartElement("Y");
                         writer.WriteAttributeString("t",j.ToString());
-                        d = GetValueSelect(out found, i, j);
+                        d = t.GetValueSelect(out found, i, j);
                         if (found) {
                             writer.WriteString(d.ToString());
                         } else {
@@ -669,7 +669,7 @@ namespace XtbmlLib {
                     // Writes beginning table tag.
                     writer.WriteStartElement("Y");
                     writer.WriteAttributeString("t",i.ToString());
-                    d = GetValue(out found, i);
+                    d = t.GetValue(out found, i);
                     if (found) {
                         writer.WriteString(d.ToString());
                     } else {

@@ -124,7 +124,7 @@ namespace XtbmlLib
 
         public void EditTable(int tableNumber)
         {
-            TableForm fm = new TableForm();
+            TableForm fm = new TableForm(this);
             Table t = GetTable(tableNumber);
             if (t == null) {
                 MessageBox.Show("Table number " + tableNumber.ToString()
@@ -143,7 +143,7 @@ namespace XtbmlLib
 
         public void EditTable(int tableNumber, Form aParent)
         {
-            TableForm fm = new TableForm();
+            TableForm fm = new TableForm(this);
             Table t = GetTable(tableNumber);
             if (t == null) {
                 MessageBox.Show("Table number " + tableNumber.ToString()
@@ -151,7 +151,6 @@ namespace XtbmlLib
                 return;
             }
             fm.SetTable(t);
-            fm.MdiParent = aParent;
             fm.EnableControls();
             if (System.Windows.Forms.DialogResult.OK == fm.ShowDialog(aParent))
             {
@@ -215,7 +214,7 @@ namespace XtbmlLib
             TableDefWizardForm wiz = new TableDefWizardForm();
             if (wiz.ShowDialog() == DialogResult.OK)
             {
-                TableForm fm = new TableForm();
+                TableForm fm = new TableForm(this);
                 Table t = wiz.tbl;
                 // A new table starts with a placeholder name that the user can change in the form.
                 t.TableName = "New table";
@@ -233,11 +232,10 @@ namespace XtbmlLib
             TableDefWizardForm wiz = new TableDefWizardForm();
             if (wiz.ShowDialog() == DialogResult.OK)
             {
-                TableForm fm = new TableForm();
+                TableForm fm = new TableForm(this);
                 Table t = wiz.tbl;
                 t.TableName = "New table";
                 fm.SetTable(t);
-                fm.MdiParent = aParent;
                 if (System.Windows.Forms.DialogResult.OK == fm.ShowDialog(aParent))
                 {
                     UpdateIndex();
