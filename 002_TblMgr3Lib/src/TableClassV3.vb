@@ -343,7 +343,6 @@ Public Class TableClassV3
             ElseIf fieldNum = 17 Then
                 'Redim the global array to numValues. NumValues can be set to a value between 0 and 10000
                 NumValues = CShort((SelectPeriod + 1) * (MaxSelectAge - MinAge + 1) + (MaxAge - (MaxSelectAge + SelectPeriod)))
-                ReDim f_values(NumValues)
                 ' Values are read as 8-byte doubles. Their count is derived from fields 12 to 15,
                 ' which must therefore come before field 17 in the file.
                 For indx = 0 To NumValues - 1

@@ -59,7 +59,7 @@ Public Class TableIndexClassV3
         Dim l, r, j, i As Long
         Dim ht As TableID
 
-        Dim count As Long = tables.Length
+        Dim count As Long = numTables
 
         If count < 2 Then Exit Sub 'nothing to sort
 
@@ -181,7 +181,7 @@ te:
 
     End Function
 
-    Default Public ReadOnly Property itemID(ByVal i As Long) As TableID
+    Default Public ReadOnly Property Item(ByVal i As Long) As TableID
         'access an itemID using indexing for array referencing
         Get
             Return CType(tables(i), TableID)
