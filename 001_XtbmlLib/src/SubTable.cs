@@ -168,7 +168,7 @@ namespace XtbmlLib {
             double f;
             found = false;
             if (NumAxes != 1 || !locate((TableAxis)axes[0], axisPoint, out i, out f)) return double.NaN;
-            double d = cell(i, f, 1);
+            double d = cell(i, f);
             found = !double.IsNaN(d);
             return d;
         }
@@ -184,9 +184,9 @@ namespace XtbmlLib {
             if (!locate((TableAxis)axes[0], age, out i, out f)) return double.NaN;
             if (!locate((TableAxis)axes[1], duration, out j, out g)) return double.NaN;
             int n = ((TableAxis)axes[1]).NumValues();
-            double d = cell(i * n + j, g, 1);
+            double d = cell(i * n + j, g);
             if (f > 0) {
-                d = (1 - f) * d + f * cell((i + 1) * n + j, g, 1);
+                d = (1 - f) * d + f * cell((i + 1) * n + j, g);
             }
             found = !double.IsNaN(d);
             return d;
@@ -215,11 +215,11 @@ namespace XtbmlLib {
         }
 
         /// <summary>
-        /// The cell at index i, or the value a share f of the way to the cell step further on.
+        /// The cell at index i, or the value a share f of the way to the next cell.
         /// </summary>
-        private double cell(int i, double f, int step) {
+        private double cell(int i, double f) {
             if (f == 0) return values[i];
-            return (1 - f) * values[i] + f * values[i + step];
+            return (1 - f) * values[i] + f * values[i + 1];
         }
 
         /// <summary>
@@ -234,10 +234,13 @@ namespace XtbmlLib {
             return true;
         }
 
+        /// <summary>
+        /// Index of an axis point along its axis, -1 for a point that is not one of the axis's.
+        /// </summary>
         private static int indexOnAxis(TableAxis a, int point) {
-            if (point < a.MinValue || point > a.MaxValue) return -1;
-            if ((point - a.MinValue) % a.Increment != 0) return -1;
-            return (point - a.MinValue) / a.Increment;
+            int i;
+            double f;
+            return locate(a, point, out i, out f) && f == 0 ? i : -1;
         }
     }
 }
