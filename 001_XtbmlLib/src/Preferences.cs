@@ -74,12 +74,12 @@ namespace XtbmlLib {
         /// </summary>
         public void GetFromRegistry() {
             // Registry.GetValue returns the default "Not found" when the value name is missing. It
-            // returns null when the key itself does not exist. A value stored with a non-string
-            // type makes the cast throw.
+            // returns null when the key itself does not exist, which counts as "Not found" too. A
+            // value stored with a non-string type makes the cast throw.
             string path="HKEY_CURRENT_USER\\Software\\Valdeto\\TableMgr";
-            v3_DefaultDatabase = (string)Microsoft.Win32.Registry.GetValue(path, "Default Database", "Not found");
-            tablesDirectory = (string)Microsoft.Win32.Registry.GetValue(path, "Default Directory", "Not found");
-            tableMgrVersion = (string)Microsoft.Win32.Registry.GetValue(path, "Table Manager Version", "Not found");
+            v3_DefaultDatabase = (string)Microsoft.Win32.Registry.GetValue(path, "Default Database", "Not found") ?? "Not found";
+            tablesDirectory = (string)Microsoft.Win32.Registry.GetValue(path, "Default Directory", "Not found") ?? "Not found";
+            tableMgrVersion = (string)Microsoft.Win32.Registry.GetValue(path, "Table Manager Version", "Not found") ?? "Not found";
             if (tableMgrVersion == "Not found") {
                 tableMgrVersion = "4";
             }

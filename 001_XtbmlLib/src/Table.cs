@@ -261,9 +261,13 @@ namespace XtbmlLib {
                     t.Initialize();
                     if (!ReadXmlSubtable(t)) cont = false;
                 }
+                // The normal end leaves the reader on the closing root tag; stopping anywhere
+                // else means a subtable could not be read.
+                bool ended = reader.NodeType == XmlNodeType.EndElement && reader.Depth == 0;
                 CloseReadXml();
-                // A header with no readable subtable counts as a failed read.
-                if (this.subTables.Count == 0) {
+                // A header with no readable subtable, or a subtable that could not be read,
+                // counts as a failed read.
+                if (this.subTables.Count == 0 || !ended) {
                     return false;
                 } else {
                     return true;
@@ -326,6 +330,7 @@ namespace XtbmlLib {
                 } while (reader.Name != "ContentClassification");
             } catch (XmlException) { return false;
             } catch (InvalidOperationException) { return false;
+            } catch { return false;
             }
             return true;
         }
@@ -533,25 +538,31 @@ namespace XtbmlLib {
             fs = new FileStream(pathName, FileMode.Create);
             // Opens the table at the fully qualified location given in a FileStream.
             writer = new XmlTextWriter(fs, System.Text.Encoding.UTF8);
-            // Sets indentation for readability.
-            writer.Formatting = Formatting.Indented;
-            // Writes beginning XML document declaration.
-            writer.WriteStartDocument();
-            // Writes beginning root tag.
-            writer.WriteStartElement("XTbML");
-            // The header must be fully written before any subtable. ReadXml expects
-            // ContentClassification before the first Table.
-            success = WriteXmlHeader();
-            if (success) {
-                foreach (SubTable t in subTables) {
-                    success = WriteXmlSubTable(t);
-                    if (!success) {
-                        // The root element is still closed here, so a failed write leaves a
-                        // well-formed but incomplete file.
-                        CloseWriteXml();
-                        return false;
+            try {
+                // Sets indentation for readability.
+                writer.Formatting = Formatting.Indented;
+                // Writes beginning XML document declaration.
+                writer.WriteStartDocument();
+                // Writes beginning root tag.
+                writer.WriteStartElement("XTbML");
+                // The header must be fully written before any subtable. ReadXml expects
+                // ContentClassification before the first Table.
+                success = WriteXmlHeader();
+                if (success) {
+                    foreach (SubTable t in subTables) {
+                        success = WriteXmlSubTable(t);
+                        if (!success) {
+                            // The root element is still closed here, so a failed write leaves a
+                            // well-formed but incomplete file.
+                            CloseWriteXml();
+                            return false;
+                        }
                     }
                 }
+            } catch {
+                // An exception part way still closes the file, so later reads and writes can start.
+                CloseWriteXml();
+                throw;
             }
             CloseWriteXml();
             return success;

@@ -86,6 +86,7 @@ namespace XtbmlLib
         public void ChooseFolder()
         {
             index.ChooseFolder();
+            cache.Clear();  // the chosen folder has its own tables.
             pref.TablesDirectory = index.FolderName;
             pref.WriteToRegistry();
             pickTableFm.SetIndexTable(index.IndexTable);
@@ -129,6 +130,7 @@ namespace XtbmlLib
             if (t == null) {
                 MessageBox.Show("Table number " + tableNumber.ToString()
                     + " not found.");
+                fm.Dispose();
                 return;
             }
             fm.SetTable(t);
@@ -139,6 +141,7 @@ namespace XtbmlLib
             {
                 UpdateIndex();
             }
+            fm.Dispose();
         }
 
         public void EditTable(int tableNumber, Form aParent)
@@ -148,6 +151,7 @@ namespace XtbmlLib
             if (t == null) {
                 MessageBox.Show("Table number " + tableNumber.ToString()
                         + " not found.");
+                fm.Dispose();
                 return;
             }
             fm.SetTable(t);
@@ -156,6 +160,7 @@ namespace XtbmlLib
             {
                 UpdateIndex();
             }
+            fm.Dispose();
         }
 
         /// <summary>
@@ -205,6 +210,7 @@ namespace XtbmlLib
             // The file is removed first, then the index entry. Writing the index keeps the removal
             // after a restart.
             File.Delete(TablePath(tableNumber));
+            cache.Remove(tableNumber);
             index.DeleteTable(tableNumber);
             index.Write();
         }

@@ -155,8 +155,10 @@ namespace XtbmlLib.Tests
         {
             string folder = Folder(1, 2);
             OpenTableDB db = new OpenTableDB(folder);
+            Assert.NotNull(db.GetTable(1));
             db.DeleteTable(1);
             Assert.False(File.Exists(db.TablePath(1)));
+            Assert.Null(db.GetTable(1));
             Assert.Equal(new[] { "2 Table 2" }, db.Listed);
             Assert.Equal(new[] { "2 Table 2" }, new OpenTableDB(folder).Listed);
         }
@@ -166,6 +168,7 @@ namespace XtbmlLib.Tests
         {
             string first = Folder(1), chosen = Folder(7);
             OpenTableDB db = new OpenTableDB(first);
+            Assert.NotNull(db.GetTable(1));
             WhenShown<Form>(f => {
                 TreeView tree = f.Controls.OfType<TreeView>().First();
                 TreeNode node = tree.Nodes[0].Nodes.Cast<TreeNode>().First(n => n.Text == "My Computer");
@@ -180,6 +183,7 @@ namespace XtbmlLib.Tests
             });
             db.ChooseFolder();
             Assert.Equal(new[] { "7 Table 7" }, db.Listed);
+            Assert.Null(db.GetTable(1));
             Assert.Equal(chosen, new OpenTableDB().Index.FolderName);
         }
 

@@ -94,7 +94,7 @@ namespace XtbmlLib.Tests
         }
 
         [Fact]
-        public void ReadXmlRefusesOtherExtensionsAndMissingFiles()
+        public void ReadXmlRefusesOtherExtensionsMissingAndBrokenFiles()
         {
             string folder = TempFolder();
             Assert.True(SelectTable().WriteXml(Path.Combine(folder, "t1.xml")));
@@ -102,6 +102,13 @@ namespace XtbmlLib.Tests
             Table r = new Table();
             Assert.False(r.ReadXml(Path.Combine(folder, "t1.txt")));
             Assert.False(r.ReadXml(Path.Combine(folder, "t2.xml")));
+            // A table number that is no number, then a broken second subtable: each read fails and
+            // closes the file, so the good file still reads afterwards.
+            string xml = File.ReadAllText(Path.Combine(folder, "t1.xml")), broken = Path.Combine(folder, "t3.xml");
+            File.WriteAllText(broken, xml.Replace("<TableIdentity>", "<TableIdentity>x"));
+            Assert.False(r.ReadXml(broken));
+            File.WriteAllText(broken, xml.Insert(xml.LastIndexOf("<ScalingFactor>") + 15, "x"));
+            Assert.False(r.ReadXml(broken));
             Assert.True(r.ReadXml(Path.Combine(folder, "t1.xml")));
         }
 

@@ -343,6 +343,7 @@ Public Class TableClassV3
             ElseIf fieldNum = 17 Then
                 'Redim the global array to numValues. NumValues can be set to a value between 0 and 10000
                 NumValues = CShort((SelectPeriod + 1) * (MaxSelectAge - MinAge + 1) + (MaxAge - (MaxSelectAge + SelectPeriod)))
+                ReDim f_values(NumValues - 1)
                 ' Values are read as 8-byte doubles. Their count is derived from fields 12 to 15,
                 ' which must therefore come before field 17 in the file.
                 For indx = 0 To NumValues - 1
@@ -491,7 +492,7 @@ Public Class TableClassV3
         found = 1
         found = InStr(found, inString, ControlChars.Lf)
         Do While found > 0
-            inString = Mid(inString, 1, found - 1) & ControlChars.Cr & Mid(inString, found, 10000)
+            inString = Mid(inString, 1, found - 1) & ControlChars.Cr & Mid(inString, found)
             ' The inserted Cr moves the Lf to found + 1, so the search resumes at found + 2 to
             ' avoid matching it again.
             found = InStr(found + 2, inString, ControlChars.Lf)

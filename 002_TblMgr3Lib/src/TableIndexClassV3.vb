@@ -59,7 +59,7 @@ Public Class TableIndexClassV3
         Dim l, r, j, i As Long
         Dim ht As TableID
 
-        Dim count As Long = numTables
+        Dim count As Long = tables.Length
 
         If count < 2 Then Exit Sub 'nothing to sort
 
@@ -119,12 +119,14 @@ DoWhile:
 
         fileName = fileName & ".ndx"
         fNnum2 = FreeFile()
+        ' Binary mode would create a missing file, so a missing index goes to the error message.
+        If Not System.IO.File.Exists(fileName) Then GoTo te
         FileOpen(fNnum2, fileName, OpenMode.Binary)
         ' The header is 58 bytes and each record 90, so a 238-byte file holds 2 tables.
         numTables = (LOF(fNnum2) - 58) / 90
         ' Seek is 1-based, so 59 is the first byte after the header.
         Seek(fNnum2, 59) ' 59 is the start of the index
-        ReDim tables(numTables)
+        ReDim tables(numTables - 1)
         Dim i As Integer
         For i = 0 To numTables - 1
             tables(i) = New TableID
@@ -144,6 +146,8 @@ DoWhile:
 te:
         ' Errors show a message box instead of being raised.
         ReDim tables(0)
+        numTables = 0
+        FileClose(fNnum2)
         MsgBox("Unable to read the database version 3 index file: " & fileName & vbNewLine & _
                 "No tables are in the index.")
 
