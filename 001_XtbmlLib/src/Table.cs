@@ -1001,25 +1001,25 @@ namespace XtbmlLib {
                 // duration 1 policy:
                 // let x = attained age of lookup
                 // let y = issue age
-                // let d = maxSelectAge
+                // let d = selectPeriod
                 // x = d + s
-                int MaxSelectAge = ((TableAxis)subTables[0].Axes[1]).MaxValue;
-                int attainedAge = axisPoint - MaxSelectAge;
-                int duration = MaxSelectAge + 1;
-                // check if attained age is too low
-                if (attainedAge < ((TableAxis)subTables[0].Axes[0]).MinValue) {
-                    // adjust duration to compensate for attainedAge being too low
-                    int t = ((TableAxis)subTables[0].Axes[0]).MinValue - attainedAge;
-                    attainedAge = attainedAge + t;
+                int selectPeriod = ((TableAxis)subTables[0].Axes[1]).MaxValue;
+                int issueAge = axisPoint - selectPeriod;
+                int duration = selectPeriod + 1;
+                // check if issue age is too low
+                if (issueAge < ((TableAxis)subTables[0].Axes[0]).MinValue) {
+                    // adjust duration to compensate for issueAge being too low
+                    int t = ((TableAxis)subTables[0].Axes[0]).MinValue - issueAge;
+                    issueAge = issueAge + t;
                     duration = duration - t;
                 }
-                // d = x - ((attainedAge-d))
+                // d = x - ((issueAge-d))
                 // try in select table
-                d = subTables[0].GetValueSelect(out found, attainedAge, duration);
+                d = subTables[0].GetValueSelect(out found, issueAge, duration);
                 if (!found) {
                     try {
                         // look up the ultimate value
-                        d = subTables[1].GetValue(out found, attainedAge + duration - 1);
+                        d = subTables[1].GetValue(out found, issueAge + duration - 1);
                     } catch {
                         // may have found it before getting to duration longer than select table
                         found = false;
