@@ -872,7 +872,7 @@ namespace XtbmlLib {
                 // With subtables, the nation comes from the first subtable. Without any, it falls
                 // back to keyword slot 2.
                 if (this.NumSubTables > 0) {
-                    return ((SubTable)SubTables[0]).Nation;
+                    return subTables[0].Nation;
                 } else {
                     return keyWords[2];
                 }
@@ -882,10 +882,9 @@ namespace XtbmlLib {
                     t.Nation = value;
                 }
                 // update keywords for quick table lookups
-                StringCollection s = keyWords;
                 // Needs at least three keywords, or RemoveAt throws.
-                s.RemoveAt(2);
-                s.Insert(2,value);
+                keyWords.RemoveAt(2);
+                keyWords.Insert(2,value);
             }
         }
 
@@ -895,7 +894,7 @@ namespace XtbmlLib {
         public int NationCode {
             get {
                 // Throws when there are no subtables, because index 0 does not exist.
-                return ((SubTable)SubTables[0]).NationCode;
+                return subTables[0].NationCode;
             }
             set {
                 foreach (SubTable t in subTables) {
@@ -933,9 +932,8 @@ namespace XtbmlLib {
             }
             set {
                 contentType = value;
-                StringCollection s = keyWords;
-                s.RemoveAt(1);
-                s.Insert(1,value);
+                keyWords.RemoveAt(1);
+                keyWords.Insert(1,value);
             }
         }
 
@@ -948,9 +946,8 @@ namespace XtbmlLib {
                 return keyWords[0];
             }
             set {
-                StringCollection s = keyWords;
-                s.RemoveAt(0);
-                s.Insert(0,value);
+                keyWords.RemoveAt(0);
+                keyWords.Insert(0,value);
             }
         }
         /// <summary>

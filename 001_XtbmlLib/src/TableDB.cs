@@ -254,8 +254,7 @@ namespace XtbmlLib
         /// </summary>
         public string TablePath(int tblNumber)
         {
-            string s = index.FolderName + "//t" + tblNumber + ".xml";
-            return s;
+            return index.FolderName + "//t" + tblNumber + ".xml";
         }
 
         public Preferences GetPreferences()
@@ -265,10 +264,8 @@ namespace XtbmlLib
 
         public void ShowHelp()
         {       
-            // This instance serves only to find the assembly holding Table. The help file is
-            // looked for beside that assembly.
-            Table t = new Table();       
-            Assembly a = Assembly.GetAssembly(t.GetType());
+            // The help file is looked for beside the assembly holding Table.
+            Assembly a = Assembly.GetAssembly(typeof(Table));
             string s = a.Location;
             s = Path.GetDirectoryName(s);
             s += "\\TM45_Help.chm";
