@@ -173,7 +173,7 @@ Public Class PickTableForm
 
     Private Sub MiscRadioButton_CheckedChanged(
     ByVal sender As System.Object, ByVal e As System.EventArgs)
-        usage = 7
+        usage = UsageRefs.Usages.Misc
         UpdateTablesList()
     End Sub
 
