@@ -114,18 +114,18 @@ DoWhile:
 
 
     Public Sub readIndex(ByVal fileName As String)
-        On Error GoTo te
-        Dim fNnum2 As Integer
+        On Error GoTo indexError
+        Dim fileNum As Integer
 
         fileName = fileName & ".ndx"
-        fNnum2 = FreeFile()
+        fileNum = FreeFile()
         ' Binary mode would create a missing file, so a missing index goes to the error message.
-        If Not System.IO.File.Exists(fileName) Then GoTo te
-        FileOpen(fNnum2, fileName, OpenMode.Binary)
+        If Not System.IO.File.Exists(fileName) Then GoTo indexError
+        FileOpen(fileNum, fileName, OpenMode.Binary)
         ' The header is 58 bytes and each record 90, so a 238-byte file holds 2 tables.
-        numTables = (LOF(fNnum2) - 58) / 90
+        numTables = (LOF(fileNum) - 58) / 90
         ' Seek is 1-based, so 59 is the first byte after the header.
-        Seek(fNnum2, 59) ' 59 is the start of the index
+        Seek(fileNum, 59) ' 59 is the start of the index
         ReDim tables(numTables - 1)
         Dim i As Integer
         For i = 0 To numTables - 1
@@ -133,21 +133,21 @@ DoWhile:
             tables(i).Initialize()
             ' Fields are read in record order; reordering these calls misaligns every later
             ' record.
-            FileGet(fNnum2, tables(i).TableNumber)
-            FileGet(fNnum2, tables(i).TableName, , False)
-            FileGet(fNnum2, tables(i).Offset)
-            FileGet(fNnum2, tables(i).Country, , False)
-            FileGet(fNnum2, tables(i).Usage)
+            FileGet(fileNum, tables(i).TableNumber)
+            FileGet(fileNum, tables(i).TableName, , False)
+            FileGet(fileNum, tables(i).Offset)
+            FileGet(fileNum, tables(i).Country, , False)
+            FileGet(fileNum, tables(i).Usage)
         Next i
-        FileClose(fNnum2)
+        FileClose(fileNum)
         Exit Sub
 
         'if there is an error, clear index and inform user
-te:
+indexError:
         ' Errors show a message box instead of being raised.
         ReDim tables(0)
         numTables = 0
-        FileClose(fNnum2)
+        FileClose(fileNum)
         MsgBox("Unable to read the database version 3 index file: " & fileName & vbNewLine & _
                 "No tables are in the index.")
 
@@ -188,7 +188,7 @@ te:
     Default Public ReadOnly Property Item(ByVal i As Long) As TableID
         'access an itemID using indexing for array referencing
         Get
-            Return CType(tables(i), TableID)
+            Return tables(i)
         End Get
     End Property
 
