@@ -197,13 +197,12 @@ Public Class TableClassV3
     Public Function getValue(ByVal age As Integer, ByVal dur As Integer) As Double Implements ITableV3.getValue
         Dim valueNum As Long
         Dim actAge As Integer
-        Dim value As Double
 
         If dur <= 1 Then
             dur = 1
         End If
         ' Attained age: issue age 21 at duration 2 gives 22.
-        actAge = CInt(age + dur - 1)
+        actAge = age + dur - 1
         ' With no select period the table is one row indexed by attained age from MinAge.
         If Me.SelectPeriod = 0 Then
             valueNum = actAge - Me.MinAge
@@ -219,14 +218,14 @@ Public Class TableClassV3
                 'We're in the Select section
                 If age > MaxSelectAge Then
                     'We're in the Select section, past the last Select age
-                    valueNum = CShort(MaxSelectAge - MinAge) * (SelectPeriod + 1) + (actAge - MaxSelectAge)
+                    valueNum = (MaxSelectAge - MinAge) * (SelectPeriod + 1) + (actAge - MaxSelectAge)
                 ElseIf dur - 1 <= SelectPeriod Then
                     'We're in the Select section within select ages
-                    valueNum = CLng((age - MinAge) * (SelectPeriod + 1) + (dur - 1))
+                    valueNum = (age - MinAge) * (SelectPeriod + 1) + (dur - 1)
                 Else
                     'We're past the select period - use ultimate rates associated with
                     'last select period age
-                    valueNum = CLng((actAge - SelectPeriod - MinAge + 1) * (SelectPeriod + 1) - 1)
+                    valueNum = (actAge - SelectPeriod - MinAge + 1) * (SelectPeriod + 1) - 1
                 End If
             Else
                 'We're in the Ultimate section - offset to last set of values in table
@@ -236,8 +235,7 @@ Public Class TableClassV3
         ' Clamping keeps an out-of-range age or duration on the first or last stored value.
         If valueNum < 0 Then valueNum = 0
         If valueNum >= NumValues Then valueNum = NumValues - 1
-        value = f_values(CInt(valueNum))
-        Return value
+        Return f_values(CInt(valueNum))
     End Function
 
     '**************************************************************************************************************
@@ -373,7 +371,6 @@ Public Class TableClassV3
     ''' subtable; any other type yields one subtable over MinAge to MaxAge.
     ''' </summary>
     Public Function ConvertToV4() As XtbmlLib.Table Implements ITableV3.ConvertToV4
-        Dim contentTypeDictionary As ContentTypeDictionary
         Dim countryDictionary As CountryDictionary
         Dim table As Table
         Dim subTable As SubTable
@@ -384,9 +381,8 @@ Public Class TableClassV3
 
         table = New Table
         countryDictionary = New CountryDictionary
-        contentTypeDictionary = New ContentTypeDictionary
         table.TableName = TableName
-        table.TableNumber = CInt(TableNum)
+        table.TableNumber = TableNum
         table.Comments = adjString(Comments)
         table.ContentType = CStr(ACORD_ContentType(Usage))
         ' The code is looked up from the content type string, so ACORD_ContentType and
@@ -489,8 +485,7 @@ Public Class TableClassV3
     Public Function adjString(ByVal inString As String) As String
         Dim found As Integer
         'keep \n from word wrap
-        found = 1
-        found = InStr(found, inString, ControlChars.Lf)
+        found = InStr(1, inString, ControlChars.Lf)
         Do While found > 0
             inString = Mid(inString, 1, found - 1) & ControlChars.Cr & Mid(inString, found)
             ' The inserted Cr moves the Lf to found + 1, so the search resumes at found + 2 to
